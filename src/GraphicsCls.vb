@@ -162,9 +162,9 @@ End Class
         Dim x As Single, y As Single
 
         pen = New Pen(col, 1)
-        ' The height between the points sets the font size, so the two points must differ in Y for
-        ' a positive size.
+        ' The height between the points sets the font size, at least 1 when the points share Y.
         fontSize = Math.Abs(p1.Y - p2.Y)
+        If fontSize < 1.0 Then fontSize = 1
 
         font = New Drawing.Font(FontFamily.GenericMonospace, fontSize)
         brush = New SolidBrush(col)
