@@ -88,6 +88,15 @@ Public Class JobTests
         Return False
     End Function
 
+    ''' <summary>Checks that blue touches the middle of each side of the box from (20, 20) to (120, 80); returns the canvas.</summary>
+    Private Shared Function BlueInBox(ByVal f As GraphVB.frmMain) As Bitmap
+        Dim bmp = Canvas(f)
+        For Each p In {New Point(70, 20), New Point(20, 50), New Point(120, 50), New Point(70, 80)}
+            Assert.True(Has(bmp, p.X, p.Y, Color.Blue), p.ToString())
+        Next
+        Return bmp
+    End Function
+
     ''' <summary>The pixels inside the border that differ from the canvas background.</summary>
     Private Shared Function Inked(ByVal f As GraphVB.frmMain) As List(Of Point)
         Dim bmp = Canvas(f)
@@ -143,11 +152,7 @@ Public Class JobTests
             Assert.True(f.mnuGrRect.Checked)
             Assert.False(f.mnuGrLine.Checked)
             Drag(f, 120, 80, 20, 20)
-            Dim bmp = Canvas(f)
-            For Each p In {New Point(70, 20), New Point(20, 50), New Point(120, 50), New Point(70, 80)}
-                Assert.True(Has(bmp, p.X, p.Y, Color.Blue), p.ToString())
-            Next
-            Assert.False(Has(bmp, 70, 50, Color.Blue))
+            Assert.False(Has(BlueInBox(f), 70, 50, Color.Blue))
         End Sub)
     End Sub
 
@@ -156,11 +161,7 @@ Public Class JobTests
         RunMain(Sub(f)
             f.mnuGrEllipse.PerformClick()
             Drag(f, 20, 20, 120, 80)
-            Dim bmp = Canvas(f)
-            For Each p In {New Point(70, 20), New Point(20, 50), New Point(120, 50), New Point(70, 80)}
-                Assert.True(Has(bmp, p.X, p.Y, Color.Blue), p.ToString())
-            Next
-            Assert.False(Has(bmp, 21, 21, Color.Blue))
+            Assert.False(Has(BlueInBox(f), 21, 21, Color.Blue))
         End Sub)
     End Sub
 
