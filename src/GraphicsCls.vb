@@ -185,3 +185,19 @@ End Class
         End Set
     End Property
 End Class
+
+''' <summary>
+''' Lets a picture file bring back only the list of shapes, the shapes and their points and colours.
+''' </summary>
+Public Class GraphicsBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        Dim t As Type
+
+        For Each t In New Type() {GetType(ArrayList), GetType(Point), GetType(Color), GetType(LineCls), GetType(RectCls), GetType(EllipseCls), GetType(TextCls)}
+            If t.FullName = typeName Then Return t
+        Next
+        Throw New System.Runtime.Serialization.SerializationException(typeName)
+    End Function
+End Class

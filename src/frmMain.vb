@@ -73,13 +73,16 @@ Public Class frmMain
 
         If openFileDlg.ShowDialog(Me) = DialogResult.OK Then
             CurFileName = openFileDlg.FileName '選択されたファイルを取得
-            TargetStream = File.Open(CurFileName, FileMode.Open)
+            TargetStream = File.OpenRead(CurFileName)
+            Try
+                Formatter = New SoapFormatter()
+                Formatter.Binder = New GraphicsBinder()
+                RestoredMessage = Formatter.Deserialize(TargetStream)
 
-            Formatter = New SoapFormatter()
-            RestoredMessage = Formatter.Deserialize(TargetStream)
-
-            GraphObjs = CType(RestoredMessage, ArrayList)
-            TargetStream.Close() : TargetStream = Nothing
+                GraphObjs = CType(RestoredMessage, ArrayList)
+            Finally
+                TargetStream.Close() : TargetStream = Nothing
+            End Try
 
             Me.Text = "GraphVB - " & CurFileName
             panel1.Refresh()

@@ -257,6 +257,7 @@ Public Class JobTests
     <Fact>
     Public Sub Open_ReplacesTheDrawingWithTheSavedShapesInTheirColours()
         Dim file = TempFile()
+        Dim foreign = TempFile()
         RunMain(Sub(f)
             f.mnuColorRed.PerformClick()
             Drag(f, 20, 20, 120, 20)
@@ -272,14 +273,26 @@ Public Class JobTests
             Assert.True(Has(Canvas(f), 70, 60, Color.Green))
             Assert.Equal("LinesVB", f.Text)
 
-            Answer(Sub(dlg) ChooseFile(dlg, file, "Open"))
-            f.mnuFileOpen.PerformClick()
+            ' Another program reading the file does not keep it from opening.
+            Using IO.File.OpenRead(file)
+                Answer(Sub(dlg) ChooseFile(dlg, file, "Open"))
+                f.mnuFileOpen.PerformClick()
+            End Using
             Dim bmp = Canvas(f)
             Assert.True(Has(bmp, 70, 20, Color.Red))
             Assert.False(Has(bmp, 70, 60, Color.Green))
             Assert.Equal("GraphVB - " & file, f.Text)
+
+            ' A file that holds other objects than shapes is refused and the drawing stays.
+            Using s = IO.File.Create(foreign)
+                Call New Runtime.Serialization.Formatters.Soap.SoapFormatter().Serialize(s, New ArrayList From {New Uri("http://localhost/")})
+            End Using
+            Answer(Sub(dlg) ChooseFile(dlg, foreign, "Open"))
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Sub() f.mnuFileOpen.PerformClick())
+            Assert.True(Has(Canvas(f), 70, 20, Color.Red))
         End Sub)
         IO.File.Delete(file)
+        IO.File.Delete(foreign)
     End Sub
 
     <Fact>
