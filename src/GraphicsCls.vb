@@ -99,6 +99,7 @@ End Class
 
         pen = New System.Drawing.Pen(col, 1)
         g.DrawLine(pen, p1, p2)
+        pen.Dispose()
     End Sub
 
 End Class
@@ -118,6 +119,7 @@ End Class
         pen = New System.Drawing.Pen(col, 1)
         ' getRect keeps width and height non-negative whatever corner the drag began at.
         g.DrawRectangle(pen, getRect())
+        pen.Dispose()
     End Sub
 
 End Class
@@ -137,6 +139,7 @@ End Class
 
         pen = New System.Drawing.Pen(col, 1)
         g.DrawEllipse(pen, getRect())
+        pen.Dispose()
     End Sub
 
 End Class
@@ -174,6 +177,7 @@ End Class
         x = getRect().X
         If x < 1.0 Then x = 1
         g.DrawString(txt, font, brush, x, y)
+        pen.Dispose() : font.Dispose() : brush.Dispose()
     End Sub
 
     Property Text() As String

@@ -163,6 +163,7 @@ Public Class frmMain
                 t = New TextCls(curCol, StartPoint, New Point(e.X, e.Y), strText)
                 GraphObjs.Add(t)
             End If
+            frmTB.Dispose()
             frmTB = Nothing
         End If
 
@@ -213,6 +214,7 @@ Public Class frmMain
 
         '新しい図形を描く
         RubberPoint = PrePoint
+        TempPen.Dispose()
         TempPen = New Pen(Color.White, 1)
         '新しい図形の描画
         If curShape = GraphicsCls.GrapicsObjType.LineType Then
@@ -221,6 +223,8 @@ Public Class frmMain
             TempRect = GraphicsCls.getRect(StartPoint, RubberPoint)
             dc.DrawRectangle(TempPen, TempRect)
         End If
+        TempPen.Dispose()
+        dc.Dispose()
     End Sub
 
     Private Sub mnuColor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuColorBlue.Click, mnuColorGreen.Click, mnuColorRed.Click
