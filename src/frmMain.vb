@@ -130,15 +130,12 @@ Public Class frmMain
         Dim r As RectCls
         Dim el As EllipseCls
         Dim t As TextCls
-        Dim EndPoint As Point
         Dim frmTB As frmTextBox
         Dim strText As String
         MouseStatus = False
 
         'Penを修正
         changePen()
-
-        EndPoint = New Point(e.X, e.Y)
 
         '線を追加
         If curShape = GraphicsCls.GrapicsObjType.LineType Then
@@ -192,14 +189,12 @@ Public Class frmMain
     '[panel1]マウスムーブ時に発生 
     '-----------------------------------------------------------------------------------------
     Private Sub panel1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panel1.MouseMove
-        Dim PrePoint As Point
         Dim dc As Graphics
         Dim TempPen As Pen
         Dim TempRect As Rectangle
 
         If MouseStatus = False Then Exit Sub
 
-        PrePoint = New Point(e.X, e.Y)
         dc = Me.panel1.CreateGraphics
 
         '一度前の図形を消す
@@ -213,7 +208,7 @@ Public Class frmMain
         End If
 
         '新しい図形を描く
-        RubberPoint = PrePoint
+        RubberPoint = New Point(e.X, e.Y)
         TempPen.Dispose()
         TempPen = New Pen(Color.White, 1)
         '新しい図形の描画
@@ -235,10 +230,9 @@ Public Class frmMain
         changePen()
     End Sub
     Private Sub changePen()
-        Dim st As Boolean = True
         curCol = Color.Blue
-        If mnuColorRed.Checked = st Then curCol = Color.Red
-        If mnuColorGreen.Checked = st Then curCol = Color.Green
+        If mnuColorRed.Checked Then curCol = Color.Red
+        If mnuColorGreen.Checked Then curCol = Color.Green
         statusBar1.Text = curCol.ToString()
     End Sub
     Private Sub mnuGrLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuGrLine.Click
