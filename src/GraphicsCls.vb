@@ -157,14 +157,11 @@ End Class
 
     Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics)
 
-        Dim pen As Drawing.Pen
         Dim brush As Drawing.Brush
         Dim font As Drawing.Font
-        Dim rect As Drawing.Rectangle
         Dim fontSize As Single
         Dim x As Single, y As Single
 
-        pen = New Pen(col, 1)
         ' The height between the points sets the font size, at least 1 when the points share Y.
         fontSize = Math.Abs(p1.Y - p2.Y)
         If fontSize < 1.0 Then fontSize = 1
@@ -177,7 +174,7 @@ End Class
         x = getRect().X
         If x < 1.0 Then x = 1
         g.DrawString(txt, font, brush, x, y)
-        pen.Dispose() : font.Dispose() : brush.Dispose()
+        font.Dispose() : brush.Dispose()
     End Sub
 
     Property Text() As String
