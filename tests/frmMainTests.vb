@@ -1,9 +1,9 @@
 ''' <summary>
-''' One test a job of ../shared/jobs.md: frmMain runs as Sub Main starts it, menus are clicked through their
+''' One test for each thing a user does: frmMain runs as Sub Main starts it, menus are clicked through their
 ''' MenuItems, drags raise panel1's own mouse events, modal dialogs are answered from a timer as a user
 ''' would, and results are read from what panel1 paints, the title, the status bar or the file written.
 ''' </summary>
-Public Class JobTests
+Public Class frmMainTests
 
     Private failure As Exception
 
